@@ -1,0 +1,3 @@
+Public Class CCaputureImage
+
+End Class
