@@ -385,6 +385,13 @@ Public Class CCaptureImageCanvas
         _pCanvasMousePos = e.Location
     End Sub
 
+    ''' <summary>キャンバスからマウスが出た場合は再選択マークを消す</summary>
+    Private Sub _GuiCanvas_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+        ' A position outside the canvas makes DrawReselectWindow hide the mark.
+        _pCanvasMousePos = New Point(-1, -1)
+        Call ReselectWindowControl(_pCanvasMousePos)
+    End Sub
+
     ''' <summary>キャンバスのサイズが変わったら</summary>
     ''' <param name="sender">イベント発生オブジェクト</param>
     ''' <param name="e">サイズ変更イベント</param>

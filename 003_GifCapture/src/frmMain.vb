@@ -371,6 +371,10 @@ Public Class frmMain
             If CType(My.Application.CommandLineArgs.Item(0), String).Trim() = "-minimumform" Then
                 ' The form starts minimized and so goes straight to the tray.
                 Me.WindowState = FormWindowState.Minimized
+                ' Mono drops a state set before the window is shown, so it is set again just after.
+                AddHandler Me.Shown, Sub() BeginInvoke(New MethodInvoker(Sub()
+                                                                             If Me.WindowState <> FormWindowState.Minimized Then Me.WindowState = FormWindowState.Minimized
+                                                                         End Sub))
             End If
         End If
 
