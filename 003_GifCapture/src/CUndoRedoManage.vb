@@ -90,6 +90,7 @@ Public Class CUndoRedoManage
 			CustomGUI.CSafeDispose.SafeDispose(objUndoRedOb)
 			_UndoRedoList.Item(0) = Nothing
 			_UndoRedoList.RemoveAt(0)
+			_CurrentPosIndex = _CurrentPosIndex - 1
 		Loop
 	End Sub
 

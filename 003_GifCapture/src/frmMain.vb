@@ -1669,7 +1669,7 @@ Public Class frmMain
                     ' For any other extension nothing is written, and the dialog does not reopen.
                     Case Else
                         '' 上記以外の拡張子である場合はエラー判定
-                        MessageBox.Show(String.Format("指定ファイルの拡張子 "".{0}"" は対応していない形式です。", strFileExtension), Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                        MessageBox.Show(String.Format("指定ファイルの拡張子 ""{0}"" は対応していない形式です。", strFileExtension), Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 End Select
 
             Catch ex As Exception

@@ -67,6 +67,56 @@ Public Class ProgramFixture
         Return True
     End Function
 
+    ''' <summary>The editor's canvas, as frmMain holds it.</summary>
+    Public ReadOnly Property Canvas As CCaptureImageCanvas
+        Get
+            Return Main._CaptureImageCanvas
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Another program's window: a borderless window of one colour at a known place, in front and
+    ''' focused. Closed by the caller.
+    ''' </summary>
+    Public Function ShowWindow(ByVal objBounds As Rectangle, ByVal objColor As Color) As Form
+        Dim objForm As Form = Run(Function()
+                                      Dim f As New Form With {.FormBorderStyle = FormBorderStyle.None, .StartPosition = FormStartPosition.Manual,
+                                                              .Bounds = objBounds, .BackColor = objColor, .ShowInTaskbar = False, .TopMost = True}
+                                      f.Show()
+                                      Return f
+                                  End Function)
+        Dim strId As String = Run(Function() objForm.Handle.ToString())
+        Shell("xdotool", "windowactivate --sync " & strId)
+        Shell("xdotool", "windowfocus --sync " & strId)
+        WaitFor(Function() Screen.PrimaryScreen IsNot Nothing AndAlso objForm.Visible, "the window")
+        Thread.Sleep(300)
+        Return objForm
+    End Function
+
+    ''' <summary>Presses keys on the X display and waits for the editor to show a new image.</summary>
+    Public Sub PressAndWaitForImage(ByVal strKeys As String)
+        Dim objOld As Bitmap = Run(Function() Canvas.GUIBitmapImage.DisplayImage)
+        Shell("xdotool", "key " & strKeys)
+        WaitFor(Function() Canvas.GUIBitmapImage.DisplayImage IsNot objOld, "a new image in the editor")
+    End Sub
+
+    ''' <summary>Puts the image into the editor as a user does: on the clipboard, then 貼り付け.</summary>
+    Public Sub LoadImage(ByVal objImage As Bitmap)
+        PutOnClipboard(objImage)
+        Run(Sub() Main.btnPasteFromClipbord.PerformClick())
+        WaitFor(Function() Canvas.GUIBitmapImage.ValidImage AndAlso Canvas.DisplaySize = objImage.Size, "the pasted image")
+    End Sub
+
+    ''' <summary>The editor's image as it is now.</summary>
+    Public Function EditorImage() As Bitmap
+        Return Run(Function() New Bitmap(Canvas.GUIBitmapImage.DisplayImage))
+    End Function
+
+    ''' <summary>A point of the editor's image on the screen, at the canvas's zoom.</summary>
+    Public Function ScreenPoint(ByVal objImagePoint As Point) As Point
+        Return Run(Function() Canvas._GuiCanvas.PointToScreen(Canvas._GuiCanvas.ConvPointImageToDisp(objImagePoint)))
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         If Main IsNot Nothing AndAlso Not Main.IsDisposed Then
             Run(Sub() Main.objToolStripMenuItem_Shutdown.PerformClick())
@@ -111,9 +161,20 @@ Public Module UiHelper
                   End Sub)
     End Sub
 
+    ''' <summary>Once the file dialog shows, types the path into its file name box and presses its button.</summary>
+    Public Sub WhenFileDialog(ByVal strPath As String)
+        WhenShown(Function(f) f.GetType().Name = "DialogForm",
+                  Sub(f)
+                      Dim objNameLabel As Control = f.Controls.Cast(Of Control)().First(Function(c) c.Text = "File name:")
+                      Dim objNameBox As Control = f.Controls.OfType(Of ComboBox)().OrderBy(Function(c) Math.Abs(c.Top - objNameLabel.Top)).First()
+                      objNameBox.Text = strPath
+                      f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open" OrElse b.Text = "Save").PerformClick()
+                  End Sub)
+    End Sub
+
     ''' <summary>Runs a command (xdotool, xclip) and returns its standard output.</summary>
     Public Function Shell(ByVal strFile As String, ByVal strArguments As String) As String
-        Dim objStart As New ProcessStartInfo(strFile, strArguments) With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Dim objStart As New ProcessStartInfo(strFile, strArguments) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
         Using objProcess As Process = Process.Start(objStart)
             Dim strOut As String = objProcess.StandardOutput.ReadToEnd()
             objProcess.WaitForExit()
@@ -125,7 +186,8 @@ Public Module UiHelper
     Public Sub PutOnClipboard(ByVal objImage As Bitmap)
         Dim strFile As String = Path.GetTempFileName()
         objImage.Save(strFile, Imaging.ImageFormat.Png)
-        Shell("xclip", "-selection clipboard -t image/png -i " & strFile)
+        ' xclip leaves a child serving the selection, so its output is not waited for.
+        Process.Start(New ProcessStartInfo("xclip", "-selection clipboard -t image/png -i " & strFile) With {.UseShellExecute = False}).WaitForExit()
         Dim dtmEnd As Date = Date.Now.AddSeconds(10)
         Do Until Shell("xclip", "-selection clipboard -t TARGETS -o").Contains("image/png") OrElse Date.Now > dtmEnd
             Thread.Sleep(50)

@@ -1,0 +1,52 @@
+<Collection("Program")>
+Public Class CaptureTests
+
+    Private ReadOnly _Fx As ProgramFixture
+
+    Public Sub New(ByVal fx As ProgramFixture)
+        _Fx = fx
+        _Fx.Run(Sub() _Fx.Main.SetSettings_ConvGif(False))
+    End Sub
+
+    <Fact>
+    Public Sub PrtScnCapturesTheWholeDesktopIntoTheEditorAndTheClipboard()
+        Dim objWindow As Form = _Fx.ShowWindow(New Rectangle(100, 700, 300, 200), Color.Red)
+        Try
+            _Fx.PressAndWaitForImage("Print")
+            Dim objImage As Bitmap = _Fx.Run(Function() New Bitmap(_Fx.Canvas.GUIBitmapImage.DisplayImage))
+
+            Assert.Equal(SystemInformation.VirtualScreen.Size, objImage.Size)
+            Assert.Equal(Color.Red.ToArgb(), objImage.GetPixel(250, 800).ToArgb())
+            Assert.Equal(CCaptureImageCanvas.EEditMode.ENormal, _Fx.Run(Function() _Fx.Canvas.EditMode))
+            AssertSamePixels(objImage, ReadClipboard())
+        Finally
+            _Fx.Run(Sub() objWindow.Close())
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CtrlPrtScnSelectsTheActiveWindowAndCopiesItsImage()
+        Dim objBounds As New Rectangle(120, 680, 240, 160)
+        Dim objWindow As Form = _Fx.ShowWindow(objBounds, Color.Blue)
+        Try
+            _Fx.PressAndWaitForImage("ctrl+Print")
+
+            Assert.Equal(CCaptureImageCanvas.EEditMode.ESelected, _Fx.Run(Function() _Fx.Canvas.EditMode))
+            Assert.Equal(objBounds, _Fx.Run(Function() _Fx.Canvas.SelectRange))
+            AssertSamePixels(Filled(objBounds.Width, objBounds.Height, Color.Blue), ReadClipboard())
+        Finally
+            _Fx.Run(Sub() objWindow.Close())
+        End Try
+    End Sub
+
+    Public Shared Sub AssertSamePixels(ByVal objExpected As Bitmap, ByVal objActual As Bitmap)
+        Assert.NotNull(objActual)
+        Assert.Equal(objExpected.Size, objActual.Size)
+        For y As Integer = 0 To objExpected.Height - 1 Step 3
+            For x As Integer = 0 To objExpected.Width - 1 Step 3
+                Assert.Equal(objExpected.GetPixel(x, y).ToArgb(), objActual.GetPixel(x, y).ToArgb())
+            Next
+        Next
+    End Sub
+
+End Class

@@ -1,0 +1,143 @@
+<Collection("Program")>
+Public Class EditorTests
+
+    Private ReadOnly _Fx As ProgramFixture
+
+    Public Sub New(ByVal fx As ProgramFixture)
+        _Fx = fx
+    End Sub
+
+    Private Sub Drag(ByVal objFrom As Point, ByVal objTo As Point, Optional ByVal strModifier As String = Nothing)
+        Dim p1 As Point = _Fx.ScreenPoint(objFrom)
+        Dim p2 As Point = _Fx.ScreenPoint(objTo)
+        Shell("xdotool", String.Format("mousemove {0} {1} sleep 0.2 mousedown 1 sleep 0.2 mousemove {2} {3} sleep 0.2 mousemove {4} {5} sleep 0.2 mouseup 1 sleep 0.3",
+                                       p1.X, p1.Y, (p1.X + p2.X) \ 2, (p1.Y + p2.Y) \ 2, p2.X, p2.Y))
+    End Sub
+
+    Private Sub ClickControl(ByVal objControl As Control, Optional ByVal strKeys As String = "")
+        Dim p As Point = _Fx.Run(Function() objControl.PointToScreen(New Point(objControl.Width \ 2, objControl.Height \ 2)))
+        Shell("xdotool", String.Format("mousemove {0} {1} sleep 0.2 click 1 sleep 0.3", p.X, p.Y))
+    End Sub
+
+    <Fact>
+    Public Sub SelectDragsAnAreaGripsResizeItAndAllOrAShiftClickedWindowReplaceIt()
+        _Fx.LoadImage(Filled(200, 120, Color.White))
+        _Fx.Run(Sub() _Fx.Canvas.ZoomChange(1D))
+
+        ClickControl(_Fx.Main.chkSelectBoxVisible)
+        _Fx.WaitFor(Function() _Fx.Canvas.EditMode = CCaptureImageCanvas.EEditMode.ESelecting, "選択")
+        Drag(New Point(20, 10), New Point(80, 50))
+        _Fx.WaitFor(Function() _Fx.Canvas.EditMode = CCaptureImageCanvas.EEditMode.ESelected, "the selection")
+        Assert.Equal(New Rectangle(20, 10, 60, 40), _Fx.Run(Function() _Fx.Canvas.SelectRange))
+        Assert.True(_Fx.Run(Function() _Fx.Main.btnMemorySelectRange.Enabled))
+
+        Drag(New Point(80, 50), New Point(100, 70))
+        _Fx.WaitFor(Function() _Fx.Canvas.SelectRange = New Rectangle(20, 10, 80, 60), "the grip to resize the selection")
+
+        _Fx.Run(Sub() _Fx.Main.objToolStripMenuItem_SelectAll.PerformClick())
+        Assert.Equal(New Rectangle(0, 0, 200, 120), _Fx.Run(Function() _Fx.Canvas.SelectRange))
+
+        ' A pasted image is one window; Shift and a click pick it.
+        _Fx.Run(Sub() _Fx.Canvas.SelectArea(New Rectangle(5, 5, 10, 10)))
+        Dim p As Point = _Fx.ScreenPoint(New Point(150, 100))
+        Shell("xdotool", String.Format("mousemove {0} {1} sleep 0.2 keydown shift sleep 0.2 mousemove {2} {3} sleep 0.3 click 1 sleep 0.3 keyup shift", p.X - 5, p.Y - 5, p.X, p.Y))
+        _Fx.WaitFor(Function() _Fx.Canvas.SelectRange = New Rectangle(0, 0, 200, 120), "Shift+click to pick the window")
+    End Sub
+
+    <Fact>
+    Public Sub ZoomTakesWholePercentagesFrom5To2000AndStepsWithinItsList()
+        _Fx.LoadImage(Filled(100, 100, Color.White))
+        Dim objZoom As ToolStripComboBox = _Fx.Main.objToolStripComboxZoom
+
+        ' Picked from the list
+        _Fx.Run(Sub() objZoom.SelectedIndex = Array.IndexOf(_Fx.Main.C_ZOOM_VALUES, 1.5D))
+        Assert.Equal(1.5D, _Fx.Run(Function() _Fx.Canvas.DisplayRatio))
+        ' Typed, with Enter
+        For Each strTyped As String In {"3000", "4", "12.5", "abc"}
+            _Fx.Run(Sub()
+                        objZoom.Focus()
+                        objZoom.Text = strTyped
+                    End Sub)
+            Shell("xdotool", "key --window " & _Fx.Run(Function() _Fx.Main.Handle.ToString()) & " Return")
+            Threading.Thread.Sleep(300)
+            Assert.Equal(strTyped, _Fx.Run(Function() objZoom.Text))
+            Assert.Equal(1.5D, _Fx.Run(Function() _Fx.Canvas.DisplayRatio))
+        Next
+        _Fx.Run(Sub() objZoom.Text = "2000%")
+        Shell("xdotool", "key --window " & _Fx.Run(Function() _Fx.Main.Handle.ToString()) & " Return")
+        _Fx.WaitFor(Function() _Fx.Canvas.DisplayRatio = 20D, "2000%")
+
+        ' Ctrl+wheel steps through the list and stops at both ends.
+        _Fx.Run(Sub() _Fx.Canvas.ZoomChange(New Point(10, 10), 1))
+        Assert.Equal(20D, _Fx.Run(Function() _Fx.Canvas.DisplayRatio))
+        _Fx.Run(Sub() _Fx.Canvas.ZoomChange(New Point(10, 10), -2))
+        Assert.Equal(10D, _Fx.Run(Function() _Fx.Canvas.DisplayRatio))
+        _Fx.Run(Sub() _Fx.Canvas.ZoomChange(New Point(10, 10), -100))
+        Assert.Equal(0.2D, _Fx.Run(Function() _Fx.Canvas.DisplayRatio))
+        Assert.Equal("20%", _Fx.Run(Function() objZoom.Text))
+
+        ' The shown percentage rounds half to even.
+        _Fx.Run(Sub() _Fx.Canvas.ZoomChange(0.125D))
+        Assert.Equal("12%", _Fx.Run(Function() objZoom.Text))
+        _Fx.Run(Sub() _Fx.Canvas.ZoomChange(0.135D))
+        Assert.Equal("14%", _Fx.Run(Function() objZoom.Text))
+    End Sub
+
+    <Fact>
+    Public Sub MosaicPixelatesTheSelectionAndUndoRedoStepThroughIt()
+        Dim objStripes As New Bitmap(64, 32)
+        For x As Integer = 0 To 63
+            For y As Integer = 0 To 31
+                objStripes.SetPixel(x, y, If(x Mod 2 = 0, Color.Black, Color.White))
+            Next
+        Next
+        _Fx.LoadImage(objStripes)
+        _Fx.Run(Sub()
+                    _Fx.Canvas.SelectArea(New Rectangle(0, 0, 32, 32))
+                    WhenShown(Of frmMosiceSettingDialog)(Sub(d)
+                                                              d.txtBlockWidth.Text = "8"
+                                                              d.txtBlockHeight.Text = "8"
+                                                              d.OK_Button.PerformClick()
+                                                          End Sub)
+                    _Fx.Main.btnEffectMosic.PerformClick()
+                End Sub)
+        Dim objMosaic As Bitmap = _Fx.EditorImage()
+        Assert.Equal(Color.FromArgb(127, 127, 127).ToArgb(), objMosaic.GetPixel(0, 0).ToArgb())
+        Assert.Equal(Color.FromArgb(127, 127, 127).ToArgb(), objMosaic.GetPixel(31, 31).ToArgb())
+        Assert.Equal(Color.Black.ToArgb(), objMosaic.GetPixel(32, 0).ToArgb())
+        Assert.Equal(Color.White.ToArgb(), objMosaic.GetPixel(33, 0).ToArgb())
+
+        _Fx.Run(Sub() _Fx.Main.objToolStripMenuItem_Undo.PerformClick())
+        CaptureTests.AssertSamePixels(objStripes, _Fx.EditorImage())
+        _Fx.Run(Sub() _Fx.Main.objToolStripMenuItem_Redo.PerformClick())
+        CaptureTests.AssertSamePixels(objMosaic, _Fx.EditorImage())
+    End Sub
+
+    <Fact>
+    Public Sub MosaicDialogRefusesBadSizesAndStaysOpen()
+        Dim objMessages As New List(Of String)
+        Dim blnOpenAfterError As Boolean
+        Dim objResult As DialogResult
+        _Fx.LoadImage(Filled(20, 20, Color.White))
+        _Fx.Run(Sub()
+                    WhenShown(Of frmMosiceSettingDialog)(Sub(d)
+                                                              d.txtBlockWidth.Text = "0"
+                                                              WhenMessageBox(Sub(m) objMessages.Add(m))
+                                                              d.OK_Button.PerformClick()
+                                                              blnOpenAfterError = d.Visible
+                                                              d.txtBlockWidth.Text = "8"
+                                                              d.txtBlockHeight.Text = "abc"
+                                                              WhenMessageBox(Sub(m) objMessages.Add(m))
+                                                              d.OK_Button.PerformClick()
+                                                              d.Cancel_Button.PerformClick()
+                                                              objResult = d.DialogResult
+                                                          End Sub)
+                    _Fx.Main.btnEffectMosic.PerformClick()
+                End Sub)
+        Assert.Equal({CConst.MOSIC_ERROR_WIDTH, CConst.MOSIC_ERROR_HEIGHT}, objMessages)
+        Assert.True(blnOpenAfterError)
+        Assert.Equal(DialogResult.Cancel, objResult)
+        CaptureTests.AssertSamePixels(Filled(20, 20, Color.White), _Fx.EditorImage())
+    End Sub
+
+End Class

@@ -1,0 +1,62 @@
+<Collection("Program")>
+Public Class HelpTests
+
+    Private ReadOnly _Fx As ProgramFixture
+
+    Public Sub New(ByVal fx As ProgramFixture)
+        _Fx = fx
+    End Sub
+
+    <Fact>
+    Public Sub KeyHelpShowsItsDocumentAndAMissingFileItsMessage()
+        Dim objHelp As frmRtfDocument = _Fx.Run(Function()
+                                                    _Fx.Main.objToolStripMenuItem_KeyAssignHelp.PerformClick()
+                                                    Return Application.OpenForms.OfType(Of frmRtfDocument)().Single()
+                                                End Function)
+        Assert.Contains("[Ctrl]+マウスホイール", _Fx.Run(Function() objHelp.rtbDocument.Text))
+        _Fx.Run(Sub() objHelp.Close())
+
+        Dim strDir As String = Path.GetDirectoryName(GetType(frmMain).Assembly.Location)
+        File.Move(Path.Combine(strDir, "キー操作.rtf"), Path.Combine(strDir, "キー操作.rtf.bak"))
+        Try
+            Dim strMessage As String = Nothing
+            _Fx.Run(Sub()
+                        WhenMessageBox(Sub(m) strMessage = m)
+                        _Fx.Main.objToolStripMenuItem_KeyAssignHelp.PerformClick()
+                    End Sub)
+            _Fx.WaitFor(Function() strMessage IsNot Nothing, "the message")
+            Assert.Equal("キー操作ヘルプファイル""キー操作.rtf""が見つかりません。", strMessage)
+            Assert.Empty(_Fx.Run(Function() Application.OpenForms.OfType(Of frmRtfDocument)().Where(Function(f) f.Visible).ToList()))
+        Finally
+            File.Move(Path.Combine(strDir, "キー操作.rtf.bak"), Path.Combine(strDir, "キー操作.rtf"))
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub UserManualWithoutAPdfOpenerShowsTheMessage()
+        Dim strMessage As String = Nothing
+        _Fx.Run(Sub()
+                    WhenMessageBox(Sub(m) strMessage = m)
+                    _Fx.Main.objToolStripMenuItem_Usermanual.PerformClick()
+                End Sub)
+        _Fx.WaitFor(Function() strMessage IsNot Nothing, "the message")
+        Assert.Equal("取扱説明書が開けません。PDF閲覧するソフトがインストールされていないか、取扱説明書ファイル ""GifCapture取扱説明書.pdf"" が見つかりません。", strMessage)
+    End Sub
+
+    <Fact>
+    Public Sub VersionInformationShowsTheProductAndItsVersion()
+        Dim strProduct As String = Nothing
+        Dim strVersion As String = Nothing
+        _Fx.Run(Sub()
+                    WhenShown(Of AboutBox)(Sub(f)
+                                               strProduct = f.LabelProductName.Text
+                                               strVersion = f.LabelVersion.Text
+                                               f.OKButton.PerformClick()
+                                           End Sub)
+                    _Fx.Main.objToolStripMenuItem_Version.PerformClick()
+                End Sub)
+        Assert.Equal("GifCapture", strProduct)
+        Assert.Equal("バージョン 1.0.0.0", strVersion)
+    End Sub
+
+End Class
