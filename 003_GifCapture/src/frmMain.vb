@@ -591,7 +591,9 @@ Public Class frmMain
             (Not intOldWindowState = FormWindowState.Minimized) Then
 
             '' フォームの透過率を最小にする
-            Me.Opacity = 0
+            ' Under Mono on X11 the window manager hides the iconified window itself, and an
+            ' opacity change there makes Mono lose the minimized state.
+            If Type.GetType("Mono.Runtime") Is Nothing Then Me.Opacity = 0
 
         End If
 
