@@ -37,7 +37,11 @@ Public Class ProgramFixture
         _Thread.SetApartmentState(ApartmentState.STA)
         _Thread.IsBackground = True
         _Thread.Start()
-        If Not objStarted.WaitOne(60000) Then Throw New TimeoutException("GifCapture did not open its editor.")
+        If Not objStarted.WaitOne(60000) Then
+            ' A program stuck in a dialog can't be unloaded: the run ends here.
+            Console.WriteLine("GifCapture did not open its editor.")
+            Environment.Exit(1)
+        End If
         StartedInTray = TryWaitFor(Function() Main.WindowState = FormWindowState.Minimized)
         ' Back from the tray, as 編集画面を開く does.
         Run(Sub() Main.objNotifyContextMenuStrip_OpenForm.PerformClick())
