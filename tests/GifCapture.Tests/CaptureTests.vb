@@ -39,6 +39,32 @@ Public Class CaptureTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub DrawProcCapturesTheSelectedWindowOrAfterUnSelectTheDesktop()
+        Dim objBounds As New Rectangle(700, 700, 120, 90)
+        Dim objWindow As Form = _Fx.ShowWindow(objBounds, Color.Lime)
+        Try
+            Dim objDraw As CGDIDraw.CDrawProc = _Fx.Run(Function() New CGDIDraw.CDrawProc())
+            _Fx.Run(Sub()
+                        objDraw.SelectWindows(750, 750)
+                        objDraw.DrawWindowsSelectingRect(True)
+                        objDraw.DrawWindowsSelectingRect(False)
+                    End Sub)
+            ' The outline is gone once the window has repainted.
+            Threading.Thread.Sleep(500)
+            AssertSamePixels(Filled(objBounds.Width, objBounds.Height, Color.Lime), _Fx.Run(Function() objDraw.Capture()))
+
+            _Fx.Run(Sub()
+                        objDraw.UnSelect()
+                        objDraw.RefreshDesktop()
+                    End Sub)
+            Assert.Equal(SystemInformation.VirtualScreen.Size, _Fx.Run(Function() objDraw.Capture()).Size)
+            objDraw.Dispose()
+        Finally
+            _Fx.Run(Sub() objWindow.Close())
+        End Try
+    End Sub
+
     Public Shared Sub AssertSamePixels(ByVal objExpected As Bitmap, ByVal objActual As Bitmap)
         Assert.NotNull(objActual)
         Assert.Equal(objExpected.Size, objActual.Size)
