@@ -90,7 +90,6 @@ Public Class ProgramFixture
                                       Return f
                                   End Function)
         Dim strId As String = Run(Function() objForm.Handle.ToString())
-        Shell("xdotool", "windowactivate --sync " & strId)
         Shell("xdotool", "windowfocus --sync " & strId)
         WaitFor(Function() Screen.PrimaryScreen IsNot Nothing AndAlso objForm.Visible, "the window")
         Thread.Sleep(300)
