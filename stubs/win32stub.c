@@ -17,7 +17,6 @@
 #include <stdlib.h>
 #include <string.h>
 #include <strings.h>
-#include <ctype.h>
 
 typedef int BOOL;
 typedef struct { int32_t left, top, right, bottom; } RECT;
@@ -303,7 +302,8 @@ static void *listen_keys(void *unused)
  * already holds that combination. */
 BOOL RegisterHotKey(void *hwnd, int32_t id, uint32_t modifiers, uint32_t vk)
 {
-    KeySym sym = vk == 0x2C ? XK_Print : isalnum((int)vk) ? (KeySym)tolower((int)vk) : NoSymbol;
+    /* The program registers Print Screen (VK_SNAPSHOT) only. */
+    KeySym sym = vk == 0x2C ? XK_Print : NoSymbol;
     unsigned int mods = (modifiers & MOD_ALT ? Mod1Mask : 0) | (modifiers & MOD_CONTROL ? ControlMask : 0)
                       | (modifiers & MOD_SHIFT ? ShiftMask : 0) | (modifiers & MOD_WIN ? Mod4Mask : 0);
     BOOL ok = 0;

@@ -7,14 +7,14 @@ Public Class EditorTests
         _Fx = fx
     End Sub
 
-    Private Sub Drag(ByVal objFrom As Point, ByVal objTo As Point, Optional ByVal strModifier As String = Nothing)
+    Private Sub Drag(ByVal objFrom As Point, ByVal objTo As Point)
         Dim p1 As Point = _Fx.ScreenPoint(objFrom)
         Dim p2 As Point = _Fx.ScreenPoint(objTo)
         Shell("xdotool", String.Format("mousemove {0} {1} sleep 0.2 mousedown 1 sleep 0.2 mousemove {2} {3} sleep 0.2 mousemove {4} {5} sleep 0.2 mouseup 1 sleep 0.3",
                                        p1.X, p1.Y, (p1.X + p2.X) \ 2, (p1.Y + p2.Y) \ 2, p2.X, p2.Y))
     End Sub
 
-    Private Sub ClickControl(ByVal objControl As Control, Optional ByVal strKeys As String = "")
+    Private Sub ClickControl(ByVal objControl As Control)
         Dim p As Point = _Fx.Run(Function() objControl.PointToScreen(New Point(objControl.Width \ 2, objControl.Height \ 2)))
         Shell("xdotool", String.Format("mousemove {0} {1} sleep 0.2 click 1 sleep 0.3", p.X, p.Y))
     End Sub

@@ -91,7 +91,6 @@ Public Class ProgramFixture
                                   End Function)
         Dim strId As String = Run(Function() objForm.Handle.ToString())
         Shell("xdotool", "windowfocus --sync " & strId)
-        WaitFor(Function() Screen.PrimaryScreen IsNot Nothing AndAlso objForm.Visible, "the window")
         Thread.Sleep(300)
         Return objForm
     End Function
