@@ -32,15 +32,32 @@ Public Class HelpTests
         End Try
     End Sub
 
+    ''' <summary>The desktop's opener is a script on PATH that records what it was handed.</summary>
     <Fact>
-    Public Sub UserManualWithoutAPdfOpenerShowsTheMessage()
+    Public Sub UserManualGoesToTheDesktopOpenerAndWithoutOneShowsTheMessage()
+        Dim strBin As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "opener")).FullName
+        Dim strOpened As String = Path.Combine(strBin, "opened")
+        File.WriteAllText(Path.Combine(strBin, "xdg-open"), "#!/bin/sh" & vbLf & "printf '%s' ""$1"" > """ & strOpened & """" & vbLf)
+        Shell("chmod", "+x " & Path.Combine(strBin, "xdg-open"))
+        Dim strPath As String = Environment.GetEnvironmentVariable("PATH")
         Dim strMessage As String = Nothing
-        _Fx.Run(Sub()
-                    WhenMessageBox(Sub(m) strMessage = m)
-                    _Fx.Main.objToolStripMenuItem_Usermanual.PerformClick()
-                End Sub)
-        _Fx.WaitFor(Function() strMessage IsNot Nothing, "the message")
-        Assert.Equal("取扱説明書が開けません。PDF閲覧するソフトがインストールされていないか、取扱説明書ファイル ""GifCapture取扱説明書.pdf"" が見つかりません。", strMessage)
+        Try
+            Environment.SetEnvironmentVariable("PATH", strBin & ":" & strPath)
+            _Fx.Run(Sub()
+                        WhenMessageBox(Sub(m) strMessage = m)
+                        _Fx.Main.objToolStripMenuItem_Usermanual.PerformClick()
+                    End Sub)
+            _Fx.WaitFor(Function() File.Exists(strOpened) OrElse strMessage IsNot Nothing, "the opener")
+            Assert.Null(strMessage)
+            Assert.Equal(Path.Combine(Path.GetDirectoryName(GetType(frmMain).Assembly.Location), "GifCapture取扱説明書.pdf"), File.ReadAllText(strOpened))
+
+            Environment.SetEnvironmentVariable("PATH", Path.Combine(strBin, "none"))
+            _Fx.Run(Sub() _Fx.Main.objToolStripMenuItem_Usermanual.PerformClick())
+            _Fx.WaitFor(Function() strMessage IsNot Nothing, "the message")
+            Assert.Equal("取扱説明書が開けません。PDF閲覧するソフトがインストールされていないか、取扱説明書ファイル ""GifCapture取扱説明書.pdf"" が見つかりません。", strMessage)
+        Finally
+            Environment.SetEnvironmentVariable("PATH", strPath)
+        End Try
     End Sub
 
     <Fact>
