@@ -22,7 +22,7 @@ namespace CGDIDraw
                 return;
             }
 
-            BitmapData objData = objBitmap.LockBits(objArea, ImageLockMode.ReadWrite, PixelFormat.Format32bppArgb);
+            BitmapData objData = objBitmap.LockBits(new Rectangle(Point.Empty, objBitmap.Size), ImageLockMode.ReadWrite, PixelFormat.Format32bppArgb);
             try
             {
                 for (int intTop = 0; intTop < objArea.Height; intTop += intBlockHeight)
@@ -34,7 +34,7 @@ namespace CGDIDraw
                         long lngB = 0, lngG = 0, lngR = 0, lngA = 0;
                         for (int y = intTop; y < intBottom; y++)
                         {
-                            byte* pPixel = (byte*)objData.Scan0 + y * objData.Stride + intLeft * 4;
+                            byte* pPixel = (byte*)objData.Scan0 + (objArea.Y + y) * objData.Stride + (objArea.X + intLeft) * 4;
                             for (int x = intLeft; x < intRight; x++, pPixel += 4)
                             {
                                 lngB += pPixel[0];
@@ -47,7 +47,7 @@ namespace CGDIDraw
                         long lngCount = (long)(intBottom - intTop) * (intRight - intLeft);
                         for (int y = intTop; y < intBottom; y++)
                         {
-                            byte* pPixel = (byte*)objData.Scan0 + y * objData.Stride + intLeft * 4;
+                            byte* pPixel = (byte*)objData.Scan0 + (objArea.Y + y) * objData.Stride + (objArea.X + intLeft) * 4;
                             for (int x = intLeft; x < intRight; x++, pPixel += 4)
                             {
                                 pPixel[0] = (byte)(lngB / lngCount);

@@ -960,7 +960,7 @@ Public Class frmMain
 
     Private Sub objToolStripMenuItem_InputLicenceCode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles objToolStripMenuItem_InputLicenceCode.Click
         '' プロダクトキー入力
-        CLicenseGate.InputLicenceCode(My.Application.Info.ProductName, "PRODUCT-CODE", 30, "00000000-0000-0000-0000-000000000000")
+        CLicenseGate.InputLicenceCode(My.Application.Info.ProductName, CLicenseInfo.C_LICENSE_CODE, CLicenseInfo.C_LICENSE_TRIAL_DAY, CLicenseInfo.C_TEMP_FILENAME)
     End Sub
 
     '------------------------------------------------------------------------------------
@@ -1065,12 +1065,12 @@ Public Class frmMain
         ' Masking with KeyCode Or Modifiers leaves only the key state. The comparison is true only
         ' for Ctrl alone: Ctrl+Shift does not match.
         If (CurrentModifierKeysTmp And (Keys.KeyCode Or Keys.Modifiers)) = Keys.Control Then
-            ' This rectangle is in form coordinates, the same space as e.Location, so subtracting
-            ' its location gives a point inside the displayed image.
+            ' This rectangle is in form coordinates, and so is the pointer read from the screen (Mono
+            ' gives e.Location in the control under it), so subtracting gives a point in the image.
             Dim objDispRect As Rectangle = Me._CaptureImageCanvas.ImageDispRectangleAtParent
-            If objDispRect.Contains(e.Location) Then
+            If objDispRect.Contains(Me.PointToClient(Control.MousePosition)) Then
                 '' マウスポインタ位置を取得して、座標変換処理を行う
-                Dim LocalDrawPosition As Point = e.Location - CType(objDispRect.Location, Size)
+                Dim LocalDrawPosition As Point = Me.PointToClient(Control.MousePosition) - CType(objDispRect.Location, Size)
 
                 '' ズームチェンジ処理要求
                 Call Me._CaptureImageCanvas.ZoomChange(LocalDrawPosition, CInt(e.Delta / 120))

@@ -40,9 +40,9 @@ Public Class frmSelectionListDialog
         Me.dgvSelectionList.Rows.Clear()
 
         For Each lst As CSelectionItem In _objSelectionList
-            Dim itm(8) As String
+            Dim itm(8) As Object
             itm(0) = lst.RecordNumber
-            itm(1) = lst.LockRecord.ToString
+            itm(1) = lst.LockRecord
             itm(2) = lst.Name
             itm(3) = lst.RecordDate
             ' The shown range is inclusive, so the far corner is Right - 1 and Bottom - 1; X=10

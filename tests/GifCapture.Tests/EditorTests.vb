@@ -46,8 +46,19 @@ Public Class EditorTests
 
     <Fact>
     Public Sub ZoomTakesWholePercentagesFrom5To2000AndStepsWithinItsList()
-        _Fx.LoadImage(Filled(100, 100, Color.White))
+        _Fx.LoadImage(Filled(2000, 1500, Color.White))
         Dim objZoom As ToolStripComboBox = _Fx.Main.objToolStripComboxZoom
+
+        ' Ctrl+wheel over the image zooms one step and keeps the image point under the pointer.
+        _Fx.Run(Sub() _Fx.Canvas.ZoomChange(1D))
+        Dim objPointer As New Point(200, 150)
+        Dim objUnder As Point = _Fx.Run(Function() _Fx.Canvas._GuiCanvas.ConvPointDispToImage(objPointer))
+        Dim p As Point = _Fx.Run(Function() _Fx.Canvas._GuiCanvas.PointToScreen(objPointer))
+        Shell("xdotool", String.Format("mousemove {0} {1} sleep 0.3 keydown ctrl sleep 0.2 click 4 sleep 0.2 keyup ctrl", p.X, p.Y))
+        _Fx.WaitFor(Function() _Fx.Canvas.DisplayRatio = 1.5D, "Ctrl+wheel to zoom")
+        Dim objAfter As Point = _Fx.Run(Function() _Fx.Canvas._GuiCanvas.ConvPointDispToImage(objPointer))
+        Assert.InRange(objAfter.X - objUnder.X, -1, 1)
+        Assert.InRange(objAfter.Y - objUnder.Y, -1, 1)
 
         ' Picked from the list
         _Fx.Run(Sub() objZoom.SelectedIndex = Array.IndexOf(_Fx.Main.C_ZOOM_VALUES, 1.5D))
@@ -93,7 +104,7 @@ Public Class EditorTests
         Next
         _Fx.LoadImage(objStripes)
         _Fx.Run(Sub()
-                    _Fx.Canvas.SelectArea(New Rectangle(0, 0, 32, 32))
+                    _Fx.Canvas.SelectArea(New Rectangle(16, 8, 32, 16))
                     WhenShown(Of frmMosiceSettingDialog)(Sub(d)
                                                               d.txtBlockWidth.Text = "8"
                                                               d.txtBlockHeight.Text = "8"
@@ -102,10 +113,12 @@ Public Class EditorTests
                     _Fx.Main.btnEffectMosic.PerformClick()
                 End Sub)
         Dim objMosaic As Bitmap = _Fx.EditorImage()
-        Assert.Equal(Color.FromArgb(127, 127, 127).ToArgb(), objMosaic.GetPixel(0, 0).ToArgb())
-        Assert.Equal(Color.FromArgb(127, 127, 127).ToArgb(), objMosaic.GetPixel(31, 31).ToArgb())
-        Assert.Equal(Color.Black.ToArgb(), objMosaic.GetPixel(32, 0).ToArgb())
-        Assert.Equal(Color.White.ToArgb(), objMosaic.GetPixel(33, 0).ToArgb())
+        Assert.Equal(Color.FromArgb(127, 127, 127).ToArgb(), objMosaic.GetPixel(16, 8).ToArgb())
+        Assert.Equal(Color.FromArgb(127, 127, 127).ToArgb(), objMosaic.GetPixel(47, 23).ToArgb())
+        ' Outside the selection, the image's top-left included, nothing changes.
+        Assert.Equal(Color.Black.ToArgb(), objMosaic.GetPixel(0, 0).ToArgb())
+        Assert.Equal(Color.Black.ToArgb(), objMosaic.GetPixel(48, 8).ToArgb())
+        Assert.Equal(Color.White.ToArgb(), objMosaic.GetPixel(49, 8).ToArgb())
 
         _Fx.Run(Sub() _Fx.Main.objToolStripMenuItem_Undo.PerformClick())
         CaptureTests.AssertSamePixels(objStripes, _Fx.EditorImage())
@@ -114,13 +127,20 @@ Public Class EditorTests
     End Sub
 
     <Fact>
-    Public Sub MosaicDialogRefusesBadSizesAndStaysOpen()
+    Public Sub MosaicDialogRefusesBadSizesStaysOpenAndMosaicsWithItsFirstStartSizes()
         Dim objMessages As New List(Of String)
         Dim blnOpenAfterError As Boolean
-        Dim objResult As DialogResult
-        _Fx.LoadImage(Filled(20, 20, Color.White))
+        Dim objShown As String() = Nothing
+        Dim objImage As Bitmap = Filled(20, 20, Color.White)
+        objImage.SetPixel(0, 0, Color.Black)
+        _Fx.LoadImage(objImage)
         _Fx.Run(Sub()
+                    ' As on a first start: the sizes take their settings' defaults.
+                    For Each strName As String In {"MosicBlockWidth", "MosicBlockHeight"}
+                        GifCapture.My.Settings(strName) = CInt(GifCapture.My.Settings.Properties(strName).DefaultValue)
+                    Next
                     WhenShown(Of frmMosiceSettingDialog)(Sub(d)
+                                                              objShown = {d.txtBlockWidth.Text, d.txtBlockHeight.Text}
                                                               d.txtBlockWidth.Text = "0"
                                                               WhenMessageBox(Sub(m) objMessages.Add(m))
                                                               d.OK_Button.PerformClick()
@@ -129,15 +149,22 @@ Public Class EditorTests
                                                               d.txtBlockHeight.Text = "abc"
                                                               WhenMessageBox(Sub(m) objMessages.Add(m))
                                                               d.OK_Button.PerformClick()
-                                                              d.Cancel_Button.PerformClick()
-                                                              objResult = d.DialogResult
+                                                              d.txtBlockWidth.Text = objShown(0)
+                                                              d.txtBlockHeight.Text = objShown(1)
+                                                              Using objWatch As IDisposable = WhenMessageBox(Sub(m) objMessages.Add(m))
+                                                                  d.OK_Button.PerformClick()
+                                                              End Using
+                                                              If d.DialogResult <> DialogResult.OK Then d.Cancel_Button.PerformClick()
                                                           End Sub)
                     _Fx.Main.btnEffectMosic.PerformClick()
                 End Sub)
         Assert.Equal({CConst.MOSIC_ERROR_WIDTH, CConst.MOSIC_ERROR_HEIGHT}, objMessages)
         Assert.True(blnOpenAfterError)
-        Assert.Equal(DialogResult.Cancel, objResult)
-        CaptureTests.AssertSamePixels(Filled(20, 20, Color.White), _Fx.EditorImage())
+        Assert.Equal({"5", "5"}, objShown)
+        ' No selection: the whole image, in blocks of 5x5; one black pixel of 25 in the first.
+        Dim objMosaic As Bitmap = _Fx.EditorImage()
+        Assert.Equal(Color.FromArgb(244, 244, 244).ToArgb(), objMosaic.GetPixel(4, 4).ToArgb())
+        Assert.Equal(Color.White.ToArgb(), objMosaic.GetPixel(5, 5).ToArgb())
     End Sub
 
 End Class

@@ -34,29 +34,35 @@ Public Class HelpTests
 
     ''' <summary>The desktop's opener is a script on PATH that records what it was handed.</summary>
     <Fact>
-    Public Sub UserManualGoesToTheDesktopOpenerAndWithoutOneShowsTheMessage()
+    Public Sub UserManualGoesToTheDesktopOpenerAndWithoutOneOrAViewerShowsTheMessage()
         Dim strBin As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "opener")).FullName
         Dim strOpened As String = Path.Combine(strBin, "opened")
-        File.WriteAllText(Path.Combine(strBin, "xdg-open"), "#!/bin/sh" & vbLf & "printf '%s' ""$1"" > """ & strOpened & """" & vbLf)
+        File.WriteAllText(Path.Combine(strBin, "xdg-open"), "#!/bin/sh" & vbLf & "printf '%s' ""$1"" > """ & strOpened & """" & vbLf & "exit ${OPENER_EXIT:-0}" & vbLf)
         Shell("chmod", "+x " & Path.Combine(strBin, "xdg-open"))
         Dim strPath As String = Environment.GetEnvironmentVariable("PATH")
-        Dim strMessage As String = Nothing
+        Dim OpenManual As Func(Of String) = Function()
+                                                Dim strMessage As String = Nothing
+                                                _Fx.Run(Sub()
+                                                            Using objWatch As IDisposable = WhenMessageBox(Sub(m) strMessage = m)
+                                                                _Fx.Main.objToolStripMenuItem_Usermanual.PerformClick()
+                                                            End Using
+                                                        End Sub)
+                                                Return strMessage
+                                            End Function
+        Dim strCannotOpen As String = "取扱説明書が開けません。PDF閲覧するソフトがインストールされていないか、取扱説明書ファイル ""GifCapture取扱説明書.pdf"" が見つかりません。"
         Try
             Environment.SetEnvironmentVariable("PATH", strBin & ":" & strPath)
-            _Fx.Run(Sub()
-                        WhenMessageBox(Sub(m) strMessage = m)
-                        _Fx.Main.objToolStripMenuItem_Usermanual.PerformClick()
-                    End Sub)
-            _Fx.WaitFor(Function() File.Exists(strOpened) OrElse strMessage IsNot Nothing, "the opener")
-            Assert.Null(strMessage)
+            Assert.Null(OpenManual())
             Assert.Equal(Path.Combine(Path.GetDirectoryName(GetType(frmMain).Assembly.Location), "GifCapture取扱説明書.pdf"), File.ReadAllText(strOpened))
 
+            ' xdg-open with no viewer for PDF ends with 3; then no xdg-open at all.
+            Environment.SetEnvironmentVariable("OPENER_EXIT", "3")
+            Assert.Equal(strCannotOpen, OpenManual())
             Environment.SetEnvironmentVariable("PATH", Path.Combine(strBin, "none"))
-            _Fx.Run(Sub() _Fx.Main.objToolStripMenuItem_Usermanual.PerformClick())
-            _Fx.WaitFor(Function() strMessage IsNot Nothing, "the message")
-            Assert.Equal("取扱説明書が開けません。PDF閲覧するソフトがインストールされていないか、取扱説明書ファイル ""GifCapture取扱説明書.pdf"" が見つかりません。", strMessage)
+            Assert.Equal(strCannotOpen, OpenManual())
         Finally
             Environment.SetEnvironmentVariable("PATH", strPath)
+            Environment.SetEnvironmentVariable("OPENER_EXIT", Nothing)
         End Try
     End Sub
 

@@ -141,7 +141,7 @@ Public Module UiHelper
         WhenShown(Function(f) TypeOf f Is T, Sub(f) action(DirectCast(f, T)))
     End Sub
 
-    Public Sub WhenShown(ByVal match As Func(Of Form, Boolean), ByVal action As Action(Of Form))
+    Public Function WhenShown(ByVal match As Func(Of Form, Boolean), ByVal action As Action(Of Form)) As System.Windows.Forms.Timer
         Dim objTimer As New System.Windows.Forms.Timer() With {.Interval = 50}
         AddHandler objTimer.Tick, Sub()
                                       Dim objForm As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso match(f))
@@ -152,16 +152,17 @@ Public Module UiHelper
                                       End If
                                   End Sub
         objTimer.Start()
-    End Sub
+        Return objTimer
+    End Function
 
-    ''' <summary>Once a message box shows, hands its text to the action and closes it.</summary>
-    Public Sub WhenMessageBox(ByVal action As Action(Of String))
-        WhenShown(Function(f) f.GetType().Name = "MessageBoxForm",
-                  Sub(f)
-                      action(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
-                      f.Close()
-                  End Sub)
-    End Sub
+    ''' <summary>Once a message box shows, hands its text to the action and closes it; disposing the watch stops waiting.</summary>
+    Public Function WhenMessageBox(ByVal action As Action(Of String)) As System.Windows.Forms.Timer
+        Return WhenShown(Function(f) f.GetType().Name = "MessageBoxForm",
+                         Sub(f)
+                             action(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                             f.Close()
+                         End Sub)
+    End Function
 
     ''' <summary>Once the file dialog shows, types the path into its file name box and presses its button.</summary>
     Public Sub WhenFileDialog(ByVal strPath As String)

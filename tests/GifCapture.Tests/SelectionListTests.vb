@@ -51,6 +51,7 @@ Public Class SelectionListTests
     Public Sub ListDialogDeleteSkipsProtectedRowsAndConfirmRenumbersFromZero()
         Dim objNumbers As List(Of String) = Nothing
         Dim objNames As List(Of String) = Nothing
+        Dim objChecked As Object() = Nothing
         _Fx.Run(Sub()
                     Dim objList As New CSelectionList()
                     objList.AddSelection(New CSelectionItem("a", Date.Now, New Rectangle(1, 1, 2, 2)))
@@ -59,6 +60,7 @@ Public Class SelectionListTests
                     objList.SaveToSetting()
 
                     WhenShown(Of frmSelectionListDialog)(Sub(d)
+                                                              objChecked = d.dgvSelectionList.Rows.Cast(Of DataGridViewRow)().Select(Function(r) r.Cells("colLockRecord").FormattedValue).ToArray()
                                                               d.dgvSelectionList.SelectAll()
                                                               d.btnDelete.PerformClick()
                                                               d.btnConfirm.PerformClick()
@@ -68,6 +70,8 @@ Public Class SelectionListTests
                                                           End Sub)
                     _Fx.Main.btnCallSelectRangeDetail.PerformClick()
                 End Sub)
+        ' The protected row, loaded from the settings, shows checked.
+        Assert.Equal(New Object() {False, True, False}, objChecked)
         Assert.Equal({"b"}, objNames)
         Assert.Equal({"0"}, objNumbers)
         Dim objSaved As New CSelectionList()

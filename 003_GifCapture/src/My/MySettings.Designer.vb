@@ -70,7 +70,7 @@ Namespace My
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("0")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("5")>  _
         Public Property MosicBlockHeight() As Integer
             Get
                 Return CType(Me("MosicBlockHeight"),Integer)
