@@ -35,25 +35,23 @@ Public Class LicenceGateTests
         Dim blnBlankAccepted As Boolean = True
         Dim strWarning As String = Nothing
         Dim intShown As Integer
-        Dim objStart As New Threading.Thread(Sub()
-                                                 WhenShown(Of frmLicenceDialog)(Sub(d)
-                                                                                     intShown += 1
-                                                                                     blnBlankAccepted = d.btnOK.Enabled
-                                                                                     d.LicenceCode = "WRONG-KEY"
-                                                                                     WhenMessageBox(Sub(m)
-                                                                                                        strWarning = m
-                                                                                                        WhenShown(Of frmLicenceDialog)(Sub(again)
-                                                                                                                                            intShown += 1
-                                                                                                                                            again.Button1.PerformClick()
-                                                                                                                                        End Sub)
-                                                                                                    End Sub)
-                                                                                     d.btnOK.PerformClick()
-                                                                                 End Sub)
-                                                 Call New GifCapture.My.MyApplication().Run(New String() {})
-                                             End Sub)
-        objStart.SetApartmentState(Threading.ApartmentState.STA)
-        objStart.Start()
-        Assert.True(objStart.Join(60000))
+        ' On the program's UI thread, as a second start: the gate cancels before any message loop.
+        _Fx.Run(Sub()
+                    WhenShown(Of frmLicenceDialog)(Sub(d)
+                                                        intShown += 1
+                                                        blnBlankAccepted = d.btnOK.Enabled
+                                                        d.LicenceCode = "WRONG-KEY"
+                                                        WhenMessageBox(Sub(m)
+                                                                           strWarning = m
+                                                                           WhenShown(Of frmLicenceDialog)(Sub(again)
+                                                                                                               intShown += 1
+                                                                                                               again.Button1.PerformClick()
+                                                                                                           End Sub)
+                                                                       End Sub)
+                                                        d.btnOK.PerformClick()
+                                                    End Sub)
+                    Call New GifCapture.My.MyApplication().Run(New String() {})
+                End Sub)
 
         Assert.False(blnBlankAccepted)
         Assert.Equal("このライセンスキーは無効です。" & vbCrLf & "正しいライセンスキーを入力してください。", strWarning)
