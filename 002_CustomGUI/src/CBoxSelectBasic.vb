@@ -527,10 +527,10 @@ Public Class CBoxSelectBasic
             Return _HandleTopLeft
         End Get
         Set(ByVal value As CGUIGripHandleBase)
-            _HandleTopLeft = value
             If value Is Nothing Then
                 Throw New Exception("Nothingは指定できません。無効なグリップハンドルを指定する場合はCGUIGripHandleNonクラスインスタンスを指定して下さい。")
             End If
+            _HandleTopLeft = value
         End Set
     End Property
     Public Property HandleTopCenter() As CGUIGripHandleBase
@@ -538,10 +538,10 @@ Public Class CBoxSelectBasic
             Return _HandleTopCenter
         End Get
         Set(ByVal value As CGUIGripHandleBase)
-            _HandleTopCenter = value
             If value Is Nothing Then
                 Throw New Exception("Nothingは指定できません。無効なグリップハンドルを指定する場合はCGUIGripHandleNonクラスインスタンスを指定して下さい。")
             End If
+            _HandleTopCenter = value
         End Set
     End Property
     Public Property HandleTopRight() As CGUIGripHandleBase
@@ -549,10 +549,10 @@ Public Class CBoxSelectBasic
             Return _HandleTopRight
         End Get
         Set(ByVal value As CGUIGripHandleBase)
-            _HandleTopRight = value
             If value Is Nothing Then
                 Throw New Exception("Nothingは指定できません。無効なグリップハンドルを指定する場合はCGUIGripHandleNonクラスインスタンスを指定して下さい。")
             End If
+            _HandleTopRight = value
         End Set
     End Property
     Public Property HandleMiddleLeft() As CGUIGripHandleBase
@@ -560,10 +560,10 @@ Public Class CBoxSelectBasic
             Return _HandleMiddleLeft
         End Get
         Set(ByVal value As CGUIGripHandleBase)
-            _HandleMiddleLeft = value
             If value Is Nothing Then
                 Throw New Exception("Nothingは指定できません。無効なグリップハンドルを指定する場合はCGUIGripHandleNonクラスインスタンスを指定して下さい。")
             End If
+            _HandleMiddleLeft = value
         End Set
     End Property
     '中央4つのグリップハンドルはCGUIGripHandleBoxに統合してある。
@@ -572,10 +572,10 @@ Public Class CBoxSelectBasic
             Return _HandleMiddleCenter
         End Get
         Set(ByVal value As CGUIGripHandleBase)
-            _HandleMiddleCenter = value
             If value Is Nothing Then
                 Throw New Exception("Nothingは指定できません。無効なグリップハンドルを指定する場合はCGUIGripHandleNonクラスインスタンスを指定して下さい。")
             End If
+            _HandleMiddleCenter = value
         End Set
     End Property
     Public Property HandleMiddleRight() As CGUIGripHandleBase
@@ -583,10 +583,10 @@ Public Class CBoxSelectBasic
             Return _HandleMiddleRight
         End Get
         Set(ByVal value As CGUIGripHandleBase)
-            _HandleMiddleRight = value
             If value Is Nothing Then
                 Throw New Exception("Nothingは指定できません。無効なグリップハンドルを指定する場合はCGUIGripHandleNonクラスインスタンスを指定して下さい。")
             End If
+            _HandleMiddleRight = value
         End Set
     End Property
     Public Property HandleBottomLeft() As CGUIGripHandleBase
@@ -594,10 +594,10 @@ Public Class CBoxSelectBasic
             Return _HandleBottomLeft
         End Get
         Set(ByVal value As CGUIGripHandleBase)
-            _HandleBottomLeft = value
             If value Is Nothing Then
                 Throw New Exception("Nothingは指定できません。無効なグリップハンドルを指定する場合はCGUIGripHandleNonクラスインスタンスを指定して下さい。")
             End If
+            _HandleBottomLeft = value
         End Set
     End Property
     Public Property HandleBottomCenter() As CGUIGripHandleBase
@@ -605,10 +605,10 @@ Public Class CBoxSelectBasic
             Return _HandleBottomCenter
         End Get
         Set(ByVal value As CGUIGripHandleBase)
-            _HandleBottomCenter = value
             If value Is Nothing Then
                 Throw New Exception("Nothingは指定できません。無効なグリップハンドルを指定する場合はCGUIGripHandleNonクラスインスタンスを指定して下さい。")
             End If
+            _HandleBottomCenter = value
         End Set
     End Property
     Public Property HandleBottomRight() As CGUIGripHandleBase
@@ -616,10 +616,10 @@ Public Class CBoxSelectBasic
             Return _HandleBottomRight
         End Get
         Set(ByVal value As CGUIGripHandleBase)
-            _HandleBottomRight = value
             If value Is Nothing Then
                 Throw New Exception("Nothingは指定できません。無効なグリップハンドルを指定する場合はCGUIGripHandleNonクラスインスタンスを指定して下さい。")
             End If
+            _HandleBottomRight = value
         End Set
     End Property
     ''' <summary>

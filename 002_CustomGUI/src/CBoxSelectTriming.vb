@@ -123,7 +123,9 @@ Public Class CBoxSelectTriming
         SelectionPen = _SelectionPen_Defualt
         SelectionPen.DashStyle = DashStyle.Dot
         SelectionBrush = _SelectionBrush_Defualt
-        ' Kept in the field so that Dispose releases the brush this constructor created.
+        ' Kept in the field so that Dispose releases the brush this constructor created. The
+        ' field's own first brush is released here, as it is replaced.
+        CSafeDispose.SafeDispose(_ExcludeBrush_Defualt)
         _ExcludeBrush_Defualt = New SolidBrush(objExcludeColor)
         ExcludeBrush = _ExcludeBrush_Defualt
 

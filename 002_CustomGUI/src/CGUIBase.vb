@@ -246,8 +246,8 @@ Public Class CGUIBitmapImage
 		End Get
 		Set(ByVal value As Bitmap)
 			' This object owns the bitmap it is given. Replacing it disposes the old one, and
-			' Dispose also disposes the current one.
-			CSafeDispose.SafeDispose(Me._DisplayImage)
+			' Dispose also disposes the current one. The same bitmap given again is kept.
+			If value IsNot Me._DisplayImage Then CSafeDispose.SafeDispose(Me._DisplayImage)
 			Me._DisplayImage = value
 			' Clearing the stored rectangles makes the next paint rebuild the cached bitmap from
 			' the new image.
@@ -336,10 +336,10 @@ Public Class CGUIBitmapImage
 
 		SrcRect_Int = Rectangle.Intersect(SrcRect_ScreenOrg, SrcRect_Screen)
 
-		' An element wholly outside the visible area draws nothing and leaves the cache as it is.
-		If SrcRect_Int <> Rectangle.Empty Then
-
-			DstRect = Me._Parent.ConvRectangleImageToDisp(SrcRect_Int)
+		DstRect = Me._Parent.ConvRectangleImageToDisp(SrcRect_Int)
+		' An element wholly outside the visible area, or one whose visible part is under one
+		' screen pixel, draws nothing and leaves the cache as it is.
+		If DstRect.Width > 0 And DstRect.Height > 0 Then
 
 			' The cached bitmap is reused only while the output rectangle and the visible source
 			' part are both unchanged. Otherwise it is disposed and rebuilt, so panning or zooming
@@ -359,7 +359,8 @@ Public Class CGUIBitmapImage
 					Else
 						objGrp.InterpolationMode = InterpolationMode.Default
 					End If
-					objGrp.DrawImage(Me._DisplayImage, DstRect, SrcRect_Int, GraphicsUnit.Pixel)
+					' The cache starts at DstRect's corner; the source is taken from the image's own corner.
+					objGrp.DrawImage(Me._DisplayImage, New Rectangle(Point.Empty, DstRect.Size), New Rectangle(SrcRect_Int.Location - New Size(SrcRect_Screen.Location), SrcRect_Int.Size), GraphicsUnit.Pixel)
 				End Using
 
 			End If

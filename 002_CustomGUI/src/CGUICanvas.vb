@@ -536,7 +536,9 @@ Partial Public Class CGUICanvas
         '描画処理と競合するのでスレッド間排他制御する
         If CRecursiveCall.Enter(_LockObject_SetDisplayPosition) = True Then
             ' Refresh calls from event handlers below do not repaint. ResumeLayout then repaints
-            ' once after both values are stored.
+            ' once after both values are stored, unless the caller had suspended the layout: its
+            ' own ResumeLayout repaints then.
+            Dim blnCallerSuspended As Boolean = Me.LayoutSuspened
             SuspendLayout()
             ' 指定された表示倍率に合わせて表示できるサイズを求める
             ' 画面に表示されているイメージサイズと表示可能な画面サイズの差を求める
@@ -583,7 +585,9 @@ Partial Public Class CGUICanvas
             If _ImagePosition <> objOldImagePosition Then
                 RaiseEvent EvDisplayPositionChanged(Me, objOldImagePosition, _ImagePosition)
             End If
-            ResumeLayout()
+            If blnCallerSuspended = False Then
+                ResumeLayout()
+            End If
             CRecursiveCall.Leave(_LockObject_SetDisplayPosition)
         End If
     End Sub

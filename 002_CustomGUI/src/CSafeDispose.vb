@@ -36,7 +36,8 @@ Public Class CSafeDispose
                 Dim d As IDisposable = CType(DisposeObject, IDisposable)
             End If
             Try
-                DisposeObject.Dispose()
+                ' Through the interface, so that a Dispose implemented privately is found too.
+                If TypeOf DisposeObject Is IDisposable Then CType(DisposeObject, IDisposable).Dispose() Else DisposeObject.Dispose()
             Catch ex As Exception
             End Try
             ' The caller's variable is cleared whether or not Dispose succeeded.

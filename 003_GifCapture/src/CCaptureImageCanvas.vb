@@ -446,10 +446,10 @@ Public Class CCaptureImageCanvas
     ''' <remarks></remarks>
     Private Sub objVScrollBar_Scroll(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles objVScrollBar.Scroll
         ' The vertical bar listens to Scroll, which fires on user scrolling but not when code sets
-        ' Value.
+        ' Value. It fires before Value changes, so the new position is the event's NewValue.
         If Me._blnUpdatingPreview = False Then
             'キャンバスの表示位置を移動
-            Me._GuiCanvas.SetDisplayPosition(New Point(Me.objHScrollBar.Value, Me.objVScrollBar.Value))
+            Me._GuiCanvas.SetDisplayPosition(New Point(Me.objHScrollBar.Value, e.NewValue))
         End If
     End Sub
 

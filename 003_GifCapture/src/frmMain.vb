@@ -1581,6 +1581,7 @@ Public Class frmMain
                 MessageBox.Show(String.Format("画像ファイル ""{0}"" の読み取りに失敗しました。", objOpenFileDialog_OpenImage.FileName),
                                Me.Text,
                                MessageBoxButtons.OK, MessageBoxIcon.Stop)
+                objCapturee.Dispose()
                 Return
             End Try
 
@@ -1679,10 +1680,10 @@ Public Class frmMain
                 MessageBox.Show(String.Format("指定ファイル ""{0}"" の保存に失敗しました。", strFullPath), Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Stop)
             End Try
 
-            '' イメージ保存オブジェクトを破棄する
-            objCapturee.Dispose()
-
         End If
+
+        '' イメージ保存オブジェクトを破棄する
+        objCapturee.Dispose()
     End Sub
 
 #End Region
@@ -1790,7 +1791,12 @@ Public Class frmMain
                 ' EEnd and enables the editing controls.
                 If objActiveWnd IsNot Nothing Then
                     ' The pointer argument is not used when a target window is given.
-                    Call Me.GetScreenShot(False, objActiveWnd, New Point(0, 0))
+                    Try
+                        Call Me.GetScreenShot(False, objActiveWnd, New Point(0, 0))
+                    Catch ex As Exception
+                        ' A failed capture shows its message, as CaptureProc does.
+                        MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    End Try
                 End If
 
                 '' モードを切り替える
@@ -1844,7 +1850,12 @@ Public Class frmMain
 
             Case EOpeMode.ENon  '' 無処理モード
                 '' デスクトップ全体のキャプチャー処理を行う
-                Call Me.GetScreenShot(True, Nothing, New Point(0, 0))
+                Try
+                    Call Me.GetScreenShot(True, Nothing, New Point(0, 0))
+                Catch ex As Exception
+                    ' A failed capture shows its message, as CaptureProc does.
+                    MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                End Try
 
                 '' モードを切り替える
                 Call SetMode(EOpeMode.ENon, EModeChangeFactors.EEnd)
@@ -1912,7 +1923,7 @@ Public Class frmMain
         '' デスクトップイメージのキャプチャー
         Dim objCapturee As System.Drawing.Bitmap = _DrawProc.CaptureAll()
         If objCapturee Is Nothing Then
-            ' CaptureProc shows this message. In the direct hotkey paths nothing catches it.
+            ' CaptureProc and the hotkey handlers show this message.
             Throw New Exception("キャプチャに失敗しました。")
         End If
 
@@ -2158,6 +2169,7 @@ Public Class frmMain
             objBmpToGif.Save(strTmpFilemame, System.Drawing.Imaging.ImageFormat.Gif)
         Catch ex As Exception
             '' 変換に問題があった場合はbmpの複製を出力するのみとする
+            If strTmpFilemame IsNot Nothing Then System.IO.File.Delete(strTmpFilemame)
             Dim objCopyBmp As New Bitmap(objBmp)
             ' On a save failure the caller still receives a new bitmap, a plain copy of the input.
             ' The caller can dispose the result the same way in both cases.
@@ -2409,10 +2421,13 @@ Public Class frmMain
                 btnEffectMosic.Visible = False              '' モザイクボタン
                 _CaptureImageCanvas.Visible = False         '' 編集画面
                 ' The current limits and size are saved right before shrinking, so returning to
-                ' ENon restores the editor to exactly this size.
-                _intOldMinSize = MinimumSize
-                _intOldMaxSize = MaximumSize
-                _intOldFormSize = Size
+                ' ENon restores the editor to exactly this size. Re-entering wait mode after a
+                ' failed capture keeps them, as the form is already pinned.
+                If intOldOpeMode <> EOpeMode.EWaitCapture Then
+                    _intOldMinSize = MinimumSize
+                    _intOldMaxSize = MaximumSize
+                    _intOldFormSize = Size
+                End If
                 MaximizeBox = False
                 ' Setting the minimum and maximum to the same 640x165 pins the form to that size
                 ' while waiting.

@@ -40,6 +40,23 @@ Public Class CaptureTests
     End Sub
 
     <Fact>
+    Public Sub AHotkeyCaptureThatFailsShowsItsMessage()
+        ' Without xclip on PATH, the capture can't go to the clipboard.
+        Dim strPath As String = Environment.GetEnvironmentVariable("PATH")
+        Dim strMessage As String = Nothing
+        Dim objWatch As IDisposable = _Fx.Run(Function() WhenMessageBox(Sub(m) strMessage = m))
+        Environment.SetEnvironmentVariable("PATH", Path.Combine(Path.GetTempPath(), "none"))
+        Try
+            Shell("/usr/bin/xdotool", "key Print")
+            _Fx.WaitFor(Function() strMessage IsNot Nothing, "the capture's message")
+        Finally
+            Environment.SetEnvironmentVariable("PATH", strPath)
+            _Fx.Run(Sub() objWatch.Dispose())
+        End Try
+        Assert.Contains("xclip", strMessage)
+    End Sub
+
+    <Fact>
     Public Sub DrawProcCapturesTheSelectedWindowOrAfterUnSelectTheDesktop()
         Dim objBounds As New Rectangle(700, 700, 120, 90)
         Dim objWindow As Form = _Fx.ShowWindow(objBounds, Color.Lime)

@@ -95,6 +95,26 @@ Public Class EditorTests
     End Sub
 
     <Fact>
+    Public Sub TheImageElementDrawsFromItsOwnCornerAndSkipsAPartUnderOneScreenPixel()
+        Using objCanvas As New CustomGUI.CGUICanvas() With {.Size = New Size(100, 100)},
+              objScreen As Bitmap = Filled(100, 100, Color.White),
+              g As Graphics = Graphics.FromImage(objScreen)
+            Dim objElement As New CustomGUI.CGUIBitmapImage(objCanvas, Filled(40, 40, Color.Red)) With {.Visible = True, .DisplayLocation = New Point(30, 20)}
+            objElement.InvokePaint(objCanvas, New PaintEventArgs(g, objCanvas.ClientRectangle))
+            Assert.Equal(Color.Red.ToArgb(), objScreen.GetPixel(30, 20).ToArgb())
+            Assert.Equal(Color.Red.ToArgb(), objScreen.GetPixel(69, 59).ToArgb())
+            Assert.Equal(Color.White.ToArgb(), objScreen.GetPixel(29, 19).ToArgb())
+            Assert.Equal(Color.White.ToArgb(), objScreen.GetPixel(70, 60).ToArgb())
+
+            ' At 5 %, a 10-pixel image is under one screen pixel: the paint draws nothing and doesn't throw.
+            objElement.DisplayImage = Filled(10, 10, Color.Blue)
+            objCanvas.DisplayRatio = 0.05D
+            objElement.InvokePaint(objCanvas, New PaintEventArgs(g, objCanvas.ClientRectangle))
+            Assert.Equal(Color.White.ToArgb(), objScreen.GetPixel(2, 1).ToArgb())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub MosaicPixelatesTheSelectionAndUndoRedoStepThroughIt()
         Dim objStripes As New Bitmap(64, 32)
         For x As Integer = 0 To 63

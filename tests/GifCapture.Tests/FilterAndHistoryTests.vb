@@ -39,6 +39,23 @@ Public Class FilterAndHistoryTests
         Return objEntry.SelectRectangle.X
     End Function
 
+    Private Class CDisposedThroughItsInterfaceOnly
+        Implements IDisposable
+        Public Property Disposed As Boolean
+        Private Sub DisposeIt() Implements IDisposable.Dispose
+            Disposed = True
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub SafeDisposeDisposesAnObjectHeldAsObjectThroughItsInterface()
+        Dim objDisposable As New CDisposedThroughItsInterfaceOnly()
+        Dim objHeld As Object = objDisposable
+        CustomGUI.CSafeDispose.SafeDispose(objHeld)
+        Assert.True(objDisposable.Disposed)
+        Assert.Null(objHeld)
+    End Sub
+
     <Fact>
     Public Sub HistoryKeepsTheNewestEntriesAndANewEntryDropsTheRedoBranch()
         Dim objHistory As New CUndoRedoManage(3)
