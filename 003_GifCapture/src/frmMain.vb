@@ -1068,9 +1068,10 @@ Public Class frmMain
             ' This rectangle is in form coordinates, and so is the pointer read from the screen (Mono
             ' gives e.Location in the control under it), so subtracting gives a point in the image.
             Dim objDispRect As Rectangle = Me._CaptureImageCanvas.ImageDispRectangleAtParent
-            If objDispRect.Contains(Me.PointToClient(Control.MousePosition)) Then
+            Dim objPointer As Point = Me.PointToClient(Control.MousePosition)
+            If objDispRect.Contains(objPointer) Then
                 '' マウスポインタ位置を取得して、座標変換処理を行う
-                Dim LocalDrawPosition As Point = Me.PointToClient(Control.MousePosition) - CType(objDispRect.Location, Size)
+                Dim LocalDrawPosition As Point = objPointer - CType(objDispRect.Location, Size)
 
                 '' ズームチェンジ処理要求
                 Call Me._CaptureImageCanvas.ZoomChange(LocalDrawPosition, CInt(e.Delta / 120))
