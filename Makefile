@@ -1,7 +1,7 @@
 # GifCapture under Mono on Linux. See README.md.
 CONFIG ?= Debug
 TESTS := tests/GifCapture.Tests
-APP_DIR := 003_GifCapture/src/bin/$(CONFIG)/net48
+APP_DIR := GifCapture/src/bin/$(CONFIG)/net48
 
 .PHONY: build test run
 
@@ -18,5 +18,5 @@ test: build
 
 # Starts GifCapture on the X display in $$DISPLAY; ARGS=-minimumform starts it in the tray.
 run:
-	dotnet build 003_GifCapture/src -c $(CONFIG) -nologo -v q
+	dotnet build GifCapture/src -c $(CONFIG) -nologo -v q
 	cd $(APP_DIR) && mono GifCapture.exe $(ARGS)
