@@ -64,9 +64,9 @@ namespace CGDIDraw
         }
         public CDrawProc()
         {
-            _hSelectedWindowOld = (IntPtr)0;
-            _hSelectWindow = (IntPtr)0;
-            _hLastSelectWindow = (IntPtr)0;
+            _hSelectedWindowOld = IntPtr.Zero;
+            _hSelectWindow = IntPtr.Zero;
+            _hLastSelectWindow = IntPtr.Zero;
             _intSelectedX = 0;
             _intSelectedY = 0;
 
@@ -82,7 +82,7 @@ namespace CGDIDraw
             // The handle being cleared is kept as the last selection. Zero means nothing is
             // selected.
             _hLastSelectWindow = _hSelectWindow;
-            _hSelectWindow = (IntPtr)0;
+            _hSelectWindow = IntPtr.Zero;
         }
         public Bitmap Capture()
         {
@@ -94,8 +94,8 @@ namespace CGDIDraw
             // A zero handle makes RedrawWindow work on the desktop. 0x187 combines RDW_INVALIDATE,
             // RDW_INTERNALPAINT, RDW_ERASE, RDW_ALLCHILDREN and RDW_UPDATENOW, so every child
             // window repaints before the call returns.
-            RedrawWindow((IntPtr)0, (IntPtr)0, (IntPtr)0, 0x187);
-            UpdateWindow((IntPtr)0);
+            RedrawWindow(IntPtr.Zero, IntPtr.Zero, IntPtr.Zero, 0x187);
+            UpdateWindow(IntPtr.Zero);
         }
         virtual protected void Dispose([MarshalAs(UnmanagedType.U1)] bool t)
         {

@@ -137,7 +137,7 @@ Public Class CCaptureImageCanvas
         Dim objTargetImage As Bitmap
         Dim objTargetRect As Rectangle
         ' Block sizes below 1 make the call do nothing, and no undo entry is recorded.
-        If _GUIBitmapImage.ValidImage = True And intBlockWidth >= 1 And intBlockHeight >= 1 Then
+        If _GUIBitmapImage.ValidImage = True And intBlockWidth >= CConst.MOSIC_BLOCK_WIDTH_MIN And intBlockHeight >= CConst.MOSIC_BLOCK_HEIGHT_MIN Then
 
             'フィルタ処理する範囲を決定
             Select Case _EditMode
@@ -506,11 +506,11 @@ Public Class CCaptureImageCanvas
         Else
 
             '選択されている場所が大きくなる場合
-            decXRatio = _GuiCanvas.ScreenSize.Width / (objSelectRectangle.Width * 1.2D)
+            decXRatio = _GuiCanvas.ScreenSize.Width / (objSelectRectangle.Width * CConst.CAPTURE_TIME_ZOOM_DISP_RATIO)
             ' The 1.2 factor leaves a 20% margin around the selection, and the smaller axis ratio
             ' is used so both sides fit. This branch divides by the selection width and height, so
             ' both must be nonzero; Decimal division by zero throws.
-            decYRatio = _GuiCanvas.ScreenSize.Height / (objSelectRectangle.Height * 1.2D)
+            decYRatio = _GuiCanvas.ScreenSize.Height / (objSelectRectangle.Height * CConst.CAPTURE_TIME_ZOOM_DISP_RATIO)
             If decXRatio < decYRatio Then
                 decDisplayRatio = decXRatio
             Else

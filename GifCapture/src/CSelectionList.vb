@@ -120,11 +120,11 @@ Public Class CSelectionList
         '保護していない選択範囲を日時の昇順で並び替え、古いものから削除
         '----------------------------------
         Dim objListOrderByRecordDate = (From objRecord In Me Where objRecord.LockRecord = False Order By objRecord.RecordDate Select objRecord).ToList()
-        ' Only the newest 100 unprotected items are kept, the same count as
-        ' SELECTION_LIST_UNLOCK_MAXCOUNT. With 103 they hold indexes 0 to 2, the three oldest,
-        ' which are removed; locked items have no limit.
-        If objListOrderByRecordDate.Count > 100 Then
-            For intCnt As Integer = 0 To objListOrderByRecordDate.Count - 100 - 1
+        ' Only the newest SELECTION_LIST_UNLOCK_MAXCOUNT (100) unprotected items are kept. With
+        ' 103 they hold indexes 0 to 2, the three oldest, which are removed; locked items have no
+        ' limit.
+        If objListOrderByRecordDate.Count > CConst.SELECTION_LIST_UNLOCK_MAXCOUNT Then
+            For intCnt As Integer = 0 To objListOrderByRecordDate.Count - CConst.SELECTION_LIST_UNLOCK_MAXCOUNT - 1
                 Me.Remove(objListOrderByRecordDate(intCnt))
             Next
         End If

@@ -300,14 +300,14 @@ Public Class frmMain
 
         '' +Ctrl_Shift_Prtsc キーの登録を行う
         If Me._uiHotkeyID_Ctrl_Shift_Prtscn <> 0 Then
-            ' 44 is the virtual-key code for Print Screen, the same value as Keys.PrintScreen. The
-            ' modifier flags are distinct bits, so adding them equals Or-ing them: Control + Shift
-            ' gives 6. The call returns 0 when the combination is already registered by any
-            ' window, including a second running copy of this program.
+            ' Keys.PrintScreen is the virtual-key code for Print Screen. The modifier flags are
+            ' distinct bits, so adding them equals Or-ing them: Control + Shift gives 6. The call
+            ' returns 0 when the combination is already registered by any window, including a
+            ' second running copy of this program.
             _intHotkeySuccess_Ctrl_Shift_Prtscn = RegisterHotKey(Me.Handle, _
                                                                  Me._uiHotkeyID_Ctrl_Shift_Prtscn, _
                                                                  C_HOTKEY_MOD_CONTROL + C_HOTKEY_MOD_SHIFT, _
-                                                                 44)
+                                                                 Keys.PrintScreen)
         End If
 
         '' +Ctrl_Prtsc キーの登録を行う
@@ -315,7 +315,7 @@ Public Class frmMain
             _intHotkeySuccess_Ctrl_Prtscn = RegisterHotKey(Me.Handle, _
                                                            Me._uiHotkeyID_Ctrl_Prtscn, _
                                                            C_HOTKEY_MOD_CONTROL, _
-                                                           44)
+                                                           Keys.PrintScreen)
         End If
 
         '' +Shift_Prtsc キーの登録を行う
@@ -323,7 +323,7 @@ Public Class frmMain
             _intHotkeySuccess_Shift_Prtscn = RegisterHotKey(Me.Handle, _
                                                             Me._uiHotkeyID_Shift_Prtscn, _
                                                             C_HOTKEY_MOD_SHIFT, _
-                                                            44)
+                                                            Keys.PrintScreen)
         End If
 
         '' +Alt_Prtsc キーの登録を行う
@@ -332,7 +332,7 @@ Public Class frmMain
             _intHotkeySuccess_Alt_Prtscn = RegisterHotKey(Me.Handle, _
                                                           Me._uiHotkeyID_Alt_Prtscn, _
                                                           C_HOTKEY_MOD_ALT, _
-                                                          44)
+                                                          Keys.PrintScreen)
         End If
 
         '' +Prtsc キーの登録を行う
@@ -341,7 +341,7 @@ Public Class frmMain
             _intHotkeySuccess_Prtscn = RegisterHotKey(Me.Handle, _
                                                       Me._uiHotkeyID_Prtscn, _
                                                       0, _
-                                                      44)
+                                                      Keys.PrintScreen)
         End If
 
         ' One message covers any failed combination. The other hotkeys stay registered and keep
@@ -683,7 +683,7 @@ Public Class frmMain
         Dim objSettings As New frmSetting()
 
         '' フォームタイトル設定
-        objSettings.Text = String.Format("{0} オプションの設定", Me.Text)
+        objSettings.Text = String.Format(CConst.SETTING_DIALOG, Me.Text)
 
         '' 設定オプション設定
         If objSettings.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
@@ -709,13 +709,13 @@ Public Class frmMain
         Dim objRtfDoc As New frmRtfDocument()
 
         '' 表示するドキュメントファイル名
-        objRtfDoc.DocumentFilename = "キー操作.rtf"
+        objRtfDoc.DocumentFilename = CConst.KEYASSIGN_HELPFILENAME
 
         '' フォームタイトル設定
-        objRtfDoc.Text = String.Format("{0} キー操作", Me.Text)
+        objRtfDoc.Text = String.Format(CConst.KEYASSIGN_TITLE, Me.Text)
 
         '' ファイルオープンエラーメッセージ
-        objRtfDoc.OpenErrorMessage = "キー操作ヘルプファイル""{0}""が見つかりません。"
+        objRtfDoc.OpenErrorMessage = CConst.KEYASSIGN_HELPFILELOADERROR
 
         '' 画面表示
         objRtfDoc.Show()
@@ -736,7 +736,7 @@ Public Class frmMain
         Dim strAssemblyDir As String = IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly().Location)
 
         '' 表示するドキュメントファイル名
-        Dim strFilename As String = "GifCapture取扱説明書.pdf"
+        Dim strFilename As String = CConst.USERMANUAL_FILENAME
 
         '' 総パスにする
         Dim strFullPath As String = IO.Path.Combine(strAssemblyDir, strFilename)
@@ -749,7 +749,7 @@ Public Class frmMain
             Process.Start(strFullPath)
         Catch ex As Exception
             ' One message covers both causes, because the exception is not examined.
-            MessageBox.Show(String.Format("取扱説明書が開けません。PDF閲覧するソフトがインストールされていないか、取扱説明書ファイル ""{0}"" が見つかりません。", strFilename),
+            MessageBox.Show(String.Format(CConst.USERMANUAL_ERROR, strFilename),
                             Me.Text,
                             MessageBoxButtons.OK, MessageBoxIcon.Stop)
         End Try
@@ -771,13 +771,13 @@ Public Class frmMain
         Dim objRtfDoc As New frmRtfDocument()
 
         '' 表示するドキュメントファイル名
-        objRtfDoc.DocumentFilename = "GifCapture使用許諾条件書.rtf"
+        objRtfDoc.DocumentFilename = CConst.LICENSE_FILENAME
 
         '' フォームタイトル設定
-        objRtfDoc.Text = String.Format("{0} 使用許諾条件書", Me.Text)
+        objRtfDoc.Text = String.Format(CConst.LICENSE_TITLE, Me.Text)
 
         '' ファイルオープンエラーメッセージ
-        objRtfDoc.OpenErrorMessage = "使用許諾条件書ファイル ""{0}"" が見つかりません。"
+        objRtfDoc.OpenErrorMessage = CConst.LICENSE_HELPFILELOADERROR
 
         '' 画面表示
         objRtfDoc.Show()
@@ -823,7 +823,7 @@ Public Class frmMain
         Dim objMosiceSettingDlg As New frmMosiceSettingDialog()
 
         '' フォームタイトル設定
-        objMosiceSettingDlg.Text = String.Format("{0} モザイクの設定", Me.Text)
+        objMosiceSettingDlg.Text = String.Format(CConst.MOSIC_DILOG_TITLE, Me.Text)
 
         '' 設定内容をチェック
         If objMosiceSettingDlg.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
@@ -894,7 +894,7 @@ Public Class frmMain
         Dim objSelectionListDlg As New frmSelectionListDialog()
 
         '' フォームタイトル設定
-        objSelectionListDlg.Text = String.Format("{0} 選択範囲呼び出し", Me.Text)
+        objSelectionListDlg.Text = String.Format(CConst.SELECTION_LIST_TITLE, Me.Text)
 
         '' 設定内容をチェック
         If objSelectionListDlg.ShowDialog() = System.Windows.Forms.DialogResult.OK Then

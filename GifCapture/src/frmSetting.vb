@@ -11,7 +11,7 @@ Public Class frmSetting
         End If
 
         ' Only 1 to 100 is accepted.
-        If MaxUndoCount < 1 Or MaxUndoCount > 100 Then
+        If MaxUndoCount < CConst.UNDO_MAX_COUNT_MIN Or MaxUndoCount > CConst.UNDO_MAX_COUNT_MAX Then
             MessageBox.Show(CConst.UNDO_MAX_COUNT_ERROR, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
