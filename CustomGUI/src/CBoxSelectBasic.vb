@@ -428,8 +428,7 @@ Public Class CBoxSelectBasic
             Else
                 y = _Bottom
             End If
-            Dim retPoint As New Point(x, y)
-            Return retPoint
+            Return New Point(x, y)
         End Get
         Set(ByVal value As Point)
             Dim w, h As Integer
@@ -467,8 +466,7 @@ Public Class CBoxSelectBasic
             Else
                 size.Height = _Bottom - _Top
             End If
-            Dim ret As New Rectangle(Me.DisplayLocation, size)
-            Return ret
+            Return New Rectangle(Me.DisplayLocation, size)
         End Get
         Set(ByVal value As Rectangle)
             _Left = value.Location.X
@@ -495,8 +493,7 @@ Public Class CBoxSelectBasic
             Else
                 height = _Top - _Bottom
             End If
-            Dim retRectangle As New Rectangle(0, 0, width, height)
-            Return retRectangle
+            Return New Rectangle(0, 0, width, height)
         End Get
         Set(ByVal value As Rectangle)
             Dim x, y As Integer

@@ -278,7 +278,7 @@ Public Class CBoxSelectTriming
 
         ' Example: cursor at (120, 80) in canvas client coordinates and handle at (100, 70) give
         ' an offset of (20, 10).
-        HandleMiddleCenter.DragStartOffset = (New Point(objCurPos.X - HandleMiddleCenter.X, objCurPos.Y - HandleMiddleCenter.Y))
+        HandleMiddleCenter.DragStartOffset = New Point(objCurPos.X - HandleMiddleCenter.X, objCurPos.Y - HandleMiddleCenter.Y)
     End Sub
 
 End Class

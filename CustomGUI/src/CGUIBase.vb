@@ -41,8 +41,7 @@ Public Class CGUIBase
 
 	Public Overridable Property DisplayLocation() As Point
 		Get
-			Dim objGetLocation As New Point(Me._X, Me._Y)
-			Return objGetLocation
+			Return New Point(Me._X, Me._Y)
 		End Get
 		Set(ByVal value As Point)
 			Me._X = value.X

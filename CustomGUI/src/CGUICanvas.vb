@@ -558,9 +558,6 @@ Partial Public Class CGUICanvas
             If objStorePoint.X < 0 Then
                 objStorePoint.X = 0
             End If
-            If objStorePoint.X < 0 Then
-                objStorePoint.X = 0
-            End If
             If objStorePoint.X >= objMoveMaxPoint.X Then
                 objStorePoint.X = objMoveMaxPoint.X
             End If

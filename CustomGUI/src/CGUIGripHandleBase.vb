@@ -107,7 +107,7 @@ Partial Public Class CGUIGripHandleBase
         _IsDragging = False
         ' Default hit box is 7 by 7 centred on the handle point, covering offsets -3 to +3 on both
         ' axes.
-        MouseArea = New System.Drawing.Rectangle(New System.Drawing.Point(-3, -3), CType(New System.Drawing.Point(7, 7), System.Drawing.Size))
+        MouseArea = New System.Drawing.Rectangle(New System.Drawing.Point(-3, -3), New System.Drawing.Size(7, 7))
         ' By default the handle may move anywhere inside the parent's area.
         MoveArea = argParent.Area
         DisplayLocation = MoveArea.Location
@@ -141,7 +141,7 @@ Partial Public Class CGUIGripHandleBase
         BackBrush = objBackBrush
         ExcludeBrush = objExcludeBrush
         _IsDragging = False
-        MouseArea = New System.Drawing.Rectangle(New System.Drawing.Point(-3, -3), CType(New System.Drawing.Point(7, 7), System.Drawing.Size))
+        MouseArea = New System.Drawing.Rectangle(New System.Drawing.Point(-3, -3), New System.Drawing.Size(7, 7))
         MoveArea = argParent.Area
         DisplayLocation = MoveArea.Location
         Cursor = Nothing

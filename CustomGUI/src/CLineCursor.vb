@@ -172,8 +172,6 @@ Public Class CLineCursor
     End Sub
 
     Protected Overrides Sub CheckNewLocation(ByRef objNewPoint As System.Drawing.Point)
-        Dim objAbsMouseArea As System.Drawing.Rectangle
-        objAbsMouseArea = GetAbsMouseArea()
         ' The base clamp runs first, then the fixed axis is pinned. Horizontal cursor, move area
         ' (0, 0, 640, 480), target (300, 500): the result is (0, 479).
         MyBase.CheckNewLocation(objNewPoint)

@@ -32,9 +32,6 @@ Public Class CSafeDispose
     ''' </remarks>
     Public Overloads Shared Sub SafeDispose(ByRef DisposeObject As [Object])
         If Not DisposeObject Is Nothing Then
-            If TypeOf DisposeObject Is IDisposable Then
-                Dim d As IDisposable = CType(DisposeObject, IDisposable)
-            End If
             Try
                 ' Through the interface, so that a Dispose implemented privately is found too.
                 If TypeOf DisposeObject Is IDisposable Then CType(DisposeObject, IDisposable).Dispose() Else DisposeObject.Dispose()

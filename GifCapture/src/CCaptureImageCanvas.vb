@@ -169,7 +169,6 @@ Public Class CCaptureImageCanvas
             Return Nothing
         End If
         Dim objTargetRect As Rectangle
-        Dim objSelectedImage As Bitmap
 
         Select Case _EditMode
             Case EEditMode.ESelected
@@ -181,9 +180,7 @@ Public Class CCaptureImageCanvas
         End Select
 
         'キャンバskら、該当イメージをクローンして取得
-        objSelectedImage = Me._GUIBitmapImage.GetSubImage(objTargetRect)
-
-        Return objSelectedImage
+        Return Me._GUIBitmapImage.GetSubImage(objTargetRect)
 
     End Function
 
@@ -1089,7 +1086,7 @@ Public Class CCaptureImageCanvas
             Const WS_VISIBLE As Integer = &H10000000
             For Each objWindowInfoVal As CWindowInfo In Me._WindowInfoList
                 ' Only windows with the WS_VISIBLE style bit can be picked.
-                If (CInt(objWindowInfoVal.WindowStyles) And WS_VISIBLE) <> 0 Then
+                If (objWindowInfoVal.WindowStyles And WS_VISIBLE) <> 0 Then
                     ' The first matching window in list order wins, so the list order decides
                     ' which of several overlapping windows is picked.
                     If objWindowInfoVal.BorderRectangle.Contains(objPoint) = True And blnIvisible = False Then

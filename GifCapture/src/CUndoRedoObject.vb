@@ -46,7 +46,7 @@ Public Class CUndoRedoObject
 			Else
 				lstLastInfo = New List(Of CWindowInfo)
 			End If
-			Return lstLastInfo.ToList()
+			Return lstLastInfo
 		End Get
 	End Property
 

@@ -368,7 +368,7 @@ Public Class frmMain
         If My.Application.CommandLineArgs.Count >= 1 Then
             ' Only the first argument is checked, and the match is exact and case-sensitive after
             ' trimming.
-            If CType(My.Application.CommandLineArgs.Item(0), String).Trim() = "-minimumform" Then
+            If My.Application.CommandLineArgs.Item(0).Trim() = "-minimumform" Then
                 ' The form starts minimized and so goes straight to the tray.
                 Me.WindowState = FormWindowState.Minimized
                 ' Mono drops a state set before the window is shown, so it is set again just after.
@@ -1273,7 +1273,7 @@ Public Class frmMain
         If blnSeccess Then
 
             '' 有効な入力である
-            decZoom = CDec(CDec(intZoom) / CDec(100))
+            decZoom = CDec(intZoom) / 100
 
             '' 表示用に再度数値を設定する
             objToolStripComboxZoom.Text = GetZoomString(decZoom)
@@ -1702,17 +1702,12 @@ Public Class frmMain
         '' クリップボードに画像がある場合
         If My.Computer.Clipboard.ContainsImage = True Then
 
-            Dim objCapturee As System.Drawing.Bitmap
-
             Dim objClipImg As Image = My.Computer.Clipboard.GetImage
             Try
                 If Not objClipImg Is Nothing Then
                     ' Only Bitmap clipboard contents are used. Anything else is ignored without a
                     ' message.
                     If TypeOf objClipImg Is System.Drawing.Bitmap Then
-                        '' イメージを複写
-                        objCapturee = objClipImg
-
                         Try
                             ' SetSpecImage copies the image, so disposing objClipImg in the
                             ' Finally block does not affect the canvas. The Return in the Catch
@@ -2094,7 +2089,7 @@ Public Class frmMain
         For Each objWindowInfo As CWindowInfo In objWindowList
 
             '' 表示状態のウインドウのみ対象とする
-            If (CInt(objWindowInfo.WindowStyles) And C_WS_VISIBLE) <> 0 Then
+            If (objWindowInfo.WindowStyles And C_WS_VISIBLE) <> 0 Then
 
                 '' 指定座標がウインドウ上にある場合で且つ前方ウインドウが確定していない場合
                 If objWindowInfo.BorderRectangle.Contains(objPoint) And
@@ -2102,11 +2097,8 @@ Public Class frmMain
                     '' ウインドウを取得済みフラグを設定する
                     blnFoundMouseOverWindow = True
 
-                    '' ウインドウリクタングルをボーダーリクタングルとする
-                    Dim objBorderRectngle As Rectangle = objWindowInfo.BorderRectangle
-
                     '' 対象ウインドウを特定した場合は処理を終了する
-                    Return objBorderRectngle
+                    Return objWindowInfo.BorderRectangle
                 End If
 
             End If
@@ -2141,10 +2133,9 @@ Public Class frmMain
             Call objGifBmp.Dispose()
         Else
             '' BMPのまま設定する
-            Dim objBmp As Bitmap = objCaptureBmp
             ' This branch hands over the caller's own bitmap. Both callers dispose it after this
             ' method returns.
-            Call My.Computer.Clipboard.SetImage(objBmp)
+            Call My.Computer.Clipboard.SetImage(objCaptureBmp)
         End If
 
     End Sub
@@ -2161,20 +2152,18 @@ Public Class frmMain
     Private Function ConvToGif(ByVal objBmp As Bitmap) As Bitmap
 
         '' GIFを一度ファイルに固定してから読みなおす
-        Dim objBmpToGif As Image = objBmp
         Dim strTmpFilemame As String = Nothing
         Try
             ' GetTempFileName creates an empty file. The GIF encoder then overwrites it, reducing
             ' the image to a palette of at most 256 colours.
             strTmpFilemame = My.Computer.FileSystem.GetTempFileName()
-            objBmpToGif.Save(strTmpFilemame, System.Drawing.Imaging.ImageFormat.Gif)
+            objBmp.Save(strTmpFilemame, System.Drawing.Imaging.ImageFormat.Gif)
         Catch ex As Exception
             '' 変換に問題があった場合はbmpの複製を出力するのみとする
             If strTmpFilemame IsNot Nothing Then System.IO.File.Delete(strTmpFilemame)
-            Dim objCopyBmp As New Bitmap(objBmp)
             ' On a save failure the caller still receives a new bitmap, a plain copy of the input.
             ' The caller can dispose the result the same way in both cases.
-            Return objCopyBmp
+            Return New Bitmap(objBmp)
         End Try
 
         Dim objGifBmp As New Bitmap(strTmpFilemame)
