@@ -97,7 +97,7 @@ namespace CGDIDraw
             RedrawWindow(IntPtr.Zero, IntPtr.Zero, IntPtr.Zero, 0x187);
             UpdateWindow(IntPtr.Zero);
         }
-        virtual protected void Dispose([MarshalAs(UnmanagedType.U1)] bool t)
+        virtual protected void Dispose(bool disposing)
         {
         }
         #region IDisposable

@@ -1082,15 +1082,15 @@ Public Class CCaptureImageCanvas
     ''' <remarks></remarks>
     Private Function PrevImageRectFromPoint(ByVal objPoint As Point) As Rectangle
         If Me._WindowInfoList IsNot Nothing Then
-            Dim blnIvisible As Boolean = False
+            Dim blnFoundMouseOverWindow As Boolean = False
             Const WS_VISIBLE As Integer = &H10000000
             For Each objWindowInfoVal As CWindowInfo In Me._WindowInfoList
                 ' Only windows with the WS_VISIBLE style bit can be picked.
                 If (objWindowInfoVal.WindowStyles And WS_VISIBLE) <> 0 Then
                     ' The first matching window in list order wins, so the list order decides
                     ' which of several overlapping windows is picked.
-                    If objWindowInfoVal.BorderRectangle.Contains(objPoint) = True And blnIvisible = False Then
-                        blnIvisible = True
+                    If objWindowInfoVal.BorderRectangle.Contains(objPoint) = True And blnFoundMouseOverWindow = False Then
+                        blnFoundMouseOverWindow = True
                         Return objWindowInfoVal.BorderRectangle
                     End If
                 End If

@@ -861,22 +861,22 @@ Public Class frmMain
     Private Sub btnCallSelectRange_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCallSelectRange.Click
         ' The slot filled by the remember button or the list dialog takes priority over the list's
         ' newest entry.
-        Dim _SelectRange As Rectangle
+        Dim objSelectRange As Rectangle
 
         ' 一時範囲が指定されている場合は一時範囲を優先する
-        _SelectRange = _SelectRangeLastMemory
+        objSelectRange = _SelectRangeLastMemory
 
         ' 一時範囲が指定されていない場合は一覧の最新エントリを反映する
-        If _SelectRange = Rectangle.Empty Then
+        If objSelectRange = Rectangle.Empty Then
             ' This fallback runs only when the slot is empty. A stored rectangle of (0,0,0,0) is
             ' treated as empty too.
-            _SelectRange = CSelectionList.GetLastSelectionRectangle()
+            objSelectRange = CSelectionList.GetLastSelectionRectangle()
         End If
 
         '' 該当レンジが有効な場合のみ
-        If _SelectRange <> Rectangle.Empty Then
+        If objSelectRange <> Rectangle.Empty Then
             ' When neither source has a range, the current selection is left untouched.
-            Me._CaptureImageCanvas.SelectArea(_SelectRange)
+            Me._CaptureImageCanvas.SelectArea(objSelectRange)
         End If
     End Sub
 
